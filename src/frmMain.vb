@@ -73,6 +73,8 @@ Public Class frmMain
 
     Private Sub btn_start_update_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_start_update.Click
 
+        ' A click that DoEvents hands on during a copy starts no second copy.
+        If install_active Then Exit Sub
         Dim p() As Process
         p = Process.GetProcessesByName("Tarot-SG2014")
         If p.Count > 0 Then
@@ -86,11 +88,13 @@ Public Class frmMain
         End If
 
         ListBox1.Items.Clear()
+        files_copied = 0
         ' Cleared so an earlier failed run does not mark this one as failed.
         was_error = False
         install_active = True
 
         CopyDirectory(Application.StartupPath & "/updates", "C:/users/public/Tarot-SG2014", True)
+        install_active = False
         If was_error Then
             txt_install_msg.Text = "Update failed..."
         Else : txt_install_msg.Text = "Update completed !"

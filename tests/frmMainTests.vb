@@ -93,11 +93,41 @@ Public Class frmMainTests
         Assert.Equal("Update failed...", form.txt_install_msg.Text)
         Assert.True(form.btn_start_update.Enabled)
 
+        ' A second failure after one file, as the folder "sub" can't be made over a file of that name.
         Write(Path.Combine(updates, "a.txt"), "new")
+        Write(Path.Combine(updates, "sub", "b.txt"), "b")
+        Write(Path.Combine(install, "sub"), "in the way")
+        Assert.Equal(1, MessagesShownBy(AddressOf form.btn_start_update.PerformClick))
+        Assert.Equal("1 files copied", form.txt_files_copied.Text)
+
+        File.Delete(Path.Combine(install, "sub"))
         Assert.Equal(0, MessagesShownBy(AddressOf form.btn_start_update.PerformClick))
         Assert.Equal("new", File.ReadAllText(Path.Combine(install, "a.txt")))
+        Assert.Equal("2 files copied", form.txt_files_copied.Text)
         Assert.Equal("Update completed !", form.txt_install_msg.Text)
         Assert.False(form.btn_start_update.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ClickDuringAFailedCopyLeavesItFailed()
+        Write(Path.Combine(updates, "a.txt"), "a")
+        Write(Path.Combine(updates, "sub", "b.txt"), "b")
+        Write(Path.Combine(install, "sub"), "in the way")
+        ' Once "sub" has failed, the file in the way goes and INSTALL is clicked again, as DoEvents
+        ' hands on a click during the copy.
+        Dim clicked = False
+        AddHandler form.txt_install_msg.TextChanged, Sub()
+                                                         If clicked OrElse form.txt_install_msg.Text <> "Scanning subdirectory sub" Then Exit Sub
+                                                         clicked = True
+                                                         File.Delete(Path.Combine(install, "sub"))
+                                                         form.btn_start_update.PerformClick()
+                                                     End Sub
+
+        Assert.Equal(1, MessagesShownBy(AddressOf form.btn_start_update.PerformClick))
+
+        Assert.True(clicked)
+        Assert.Equal("Update failed...", form.txt_install_msg.Text)
+        Assert.True(form.btn_start_update.Enabled)
     End Sub
 
     <Fact>
